@@ -1,11 +1,9 @@
 ' A plain stand-in for the parts of the Silverlight runtime that the program calls. Nothing is laid
 ' out or drawn: each element shows itself as text through ToString.
-Imports System.Reflection
 Imports System.Windows.Controls
 
 Namespace Global.System.Windows
     Public Class RoutedEventArgs
-        Inherits EventArgs
     End Class
 
     Public Class RoutedPropertyChangedEventArgs(Of T)
@@ -70,8 +68,8 @@ Namespace Global.System.Windows
         Private Shared Sub Build(ByVal xaml As XElement, ByVal element As Object, ByVal component As FrameworkElement)
             Dim type As Type = element.GetType()
             For Each attribute In xaml.Attributes()
-                Dim ev As EventInfo = type.GetEvent(attribute.Name.LocalName)
-                Dim prop As PropertyInfo = type.GetProperty(attribute.Name.LocalName)
+                Dim ev = type.GetEvent(attribute.Name.LocalName)
+                Dim prop = type.GetProperty(attribute.Name.LocalName)
                 If ev IsNot Nothing Then
                     ev.AddEventHandler(element, [Delegate].CreateDelegate(ev.EventHandlerType, component, attribute.Value))
                 ElseIf prop IsNot Nothing Then
@@ -286,7 +284,6 @@ End Namespace
 
 Namespace Global.System.Net
     Public Class OpenReadCompletedEventArgs
-        Inherits EventArgs
         Public Property Result As IO.Stream
         Public Property [Error] As Exception
     End Class
