@@ -19,7 +19,7 @@ Partial Public Class MainPage
     Private WithEvents pd As New PrintDocument()
     Private averyBadgesPage As New AveryBadges5395()
 
-    Private badges As List(Of BadgeInfo)
+    Private badges As New List(Of BadgeInfo)
 
     Private printAll As Boolean = False
     Private currentPrintPageIndex As Integer = 1
@@ -126,7 +126,7 @@ Partial Public Class MainPage
         Dim endIdx As Integer = (8 * (pageIndex - 1)) + 8 - 1
 
         For i As Integer = startIdx To endIdx
-            If i < badges.Count Then
+            If i >= 0 AndAlso i < badges.Count Then
                 pageOfBadges.Add(badges(i))
             End If
         Next

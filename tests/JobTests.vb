@@ -56,6 +56,8 @@ Public Class JobTests
         page.FindName("btnPrintAll").PerformClick()
         Dim firstNames = Split(printer.ToString(), "--- printed").Skip(1).Select(Function(sheet) Split(sheet, vbLf)(1))
         Assert.Equal({"Ivan Irwin", "Alice Archer", "Ivan Irwin", "Alice Archer", "Ivan Irwin"}, firstNames)
+        Dim notLoaded As Object = New MainPage()
+        notLoaded.FindName("btnPrint").PerformClick()
     End Sub
 
     <Fact>
