@@ -2,7 +2,7 @@ Imports SilverlightBarcodeAveryBadgesVB
 Imports Xunit
 
 ' Each test starts the program as the host does, with the shipped data/attendees.xml.
-Public Class JobTests
+Public Class BadgeTests
     Private ReadOnly page As Object
 
     Public Sub New()
